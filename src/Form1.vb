@@ -114,7 +114,7 @@ Public Class Form1
             d.Write(vbNewLine)
             d.Write("del /F /Q ""%iconcache%""")
             d.Write(vbNewLine)
-            d.Write("del ""%iconcache% /A""")
+            d.Write("del ""%iconcache%"" /A")
             d.Write(vbNewLine)
             d.Write("cd ""%SystemDrive%\Users\%username%\AppData\Local\Microsoft\Windows\Explorer""")
             d.Write(vbNewLine)

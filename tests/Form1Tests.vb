@@ -21,6 +21,7 @@ Public Class Form1Tests
         Dim lines = File.ReadAllLines(log)
         Assert.Equal("cmd: cd """ & folder.Replace("%", "%%") & """", lines(0))
         Assert.Contains("cmd: ie4uinit.exe -ClearIconCache", lines)
+        Assert.Contains("cmd: del ""%iconcache%"" /A", lines)
         Assert.Contains("cmd: DEL /F /S /Q /A %LocalAppData%\Microsoft\Windows\Explorer\iconcache_*.db", lines)
         Assert.Equal("explorer.exe: started", lines.Last())
         Assert.Empty(Directory.GetFiles(folder, "*.bat"))
