@@ -28,16 +28,17 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub LoadAndCloseRemoveLeftoverScriptsAndKeepOtherFiles()
+    Public Sub LoadAndCloseRemoveLeftoverScriptsAndKeepTheUsersFiles()
         Dim folder = NewCurrentFolder("scripts")
-        File.WriteAllText("old.bat", "")
-        File.WriteAllText("keep.txt", "")
         Dim form As New ric_1._1.Form1
+        Dim old = form.rand() & ".bat"
+        File.WriteAllText(old, "")
+        File.WriteAllText("build.bat", "")
         form.Show()
-        Assert.False(File.Exists("old.bat"))
-        File.WriteAllText("new.bat", "")
+        Assert.False(File.Exists(old))
+        File.WriteAllText(form.rand() & ".bat", "")
         form.Close()
-        Assert.Equal({Path.Combine(folder, "keep.txt")}, Directory.GetFiles(folder))
+        Assert.Equal({Path.Combine(folder, "build.bat")}, Directory.GetFiles(folder))
     End Sub
 
     <Fact>
