@@ -118,7 +118,7 @@ Public Class Form1
             d.Write(vbNewLine)
             d.Write("del ""%iconcache%"" /A")
             d.Write(vbNewLine)
-            d.Write("cd ""%SystemDrive%\Users\%username%\AppData\Local\Microsoft\Windows\Explorer""")
+            d.Write("cd /d ""%SystemDrive%\Users\%username%\AppData\Local\Microsoft\Windows\Explorer""")
             d.Write(vbNewLine)
             d.Write("takeown /f *.db && icacls *.db /grant:r ""%username%"":F /T  && icacls *.db /grant:r ""administrators"":F /T")
             d.Write(vbNewLine)
