@@ -141,7 +141,7 @@ Public Class Form1
             d.Write("DEL ""%~f0""")
             d.Close()
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
@@ -157,6 +157,7 @@ Public Class Form1
         Dim proc As New Process
         proc.StartInfo = startinfo
         Try
+            If e.Error IsNot Nothing Then Throw e.Error
             proc.Start()
             ' This blocks the UI thread until the elevated script exits, so Explorer is not
             ' restarted while the script is still deleting files.
@@ -168,7 +169,7 @@ Public Class Form1
         Catch ex As Exception
             ' This path is reached before the script ran, so Explorer was never killed and needs
             ' no restart.
-            MessageBox.Show("Administrator privilege denied.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            MessageBox.Show(If(e.Error Is Nothing, "Administrator privilege denied.", e.Error.Message), "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.PictureBox2.Visible = False
             Me.PictureBox1.Visible = True
         End Try
