@@ -10,7 +10,7 @@ Public Class Form1
     Dim winDir As String = Environment.GetEnvironmentVariable("windir")
     Dim UserName As String
     Dim file As String
-    Dim i As String
+    Dim scriptFile As String
     Dim x As String
     Dim rng As New Random()
     ' The names that rand() gives the scripts; other .bat files in the folder are the user's.
@@ -76,9 +76,9 @@ Public Class Form1
         rneed = 0
     End Sub
     Private Sub PictureBox1_Click(sender As Object, e As EventArgs) Handles PictureBox1.Click
-        i = rand()
+        scriptFile = rand()
         x = rand()
-        i = i + ".bat"
+        scriptFile = scriptFile + ".bat"
         x = x + ".bat"
         ' The file names must be set before the worker starts, because DoWork and
         ' RunWorkerCompleted both read them.
@@ -98,7 +98,7 @@ Public Class Form1
     Private Sub BackgroundWorker1_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles BackgroundWorker1.DoWork
 
         Try
-            Dim d As New IO.StreamWriter(My.Computer.FileSystem.CurrentDirectory & "\" & i)
+            Dim d As New IO.StreamWriter(My.Computer.FileSystem.CurrentDirectory & "\" & scriptFile)
             ' Percent signs are doubled because cmd would otherwise expand them as variables
             ' inside the quoted path.
             d.Write("cd """ & My.Computer.FileSystem.CurrentDirectory.Replace("%", "%%") & """")
@@ -152,7 +152,7 @@ Public Class Form1
         ' The runas verb raises the elevation prompt; declining it makes Start throw, which lands
         ' in the Catch below.
         startinfo.Verb = "runas"
-        startinfo.FileName = i
+        startinfo.FileName = scriptFile
         startinfo.WindowStyle = ProcessWindowStyle.Hidden
         Dim proc As New Process
         proc.StartInfo = startinfo
