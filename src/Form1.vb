@@ -17,14 +17,14 @@ Public Class Form1
     Dim scriptName As String = "^([0-9]{8}|[A-P]{8})\.bat$"
 
     ''' <summary>
-    ''' Builds an 8-character name. When rT is below 7 (6 of 10 draws), characters come from a
+    ''' Builds an 8-character name. When roll is below 7 (6 of 10 draws), characters come from a
     ''' zero-padded six-digit number; otherwise each index is drawn from 0 to 15 of the letter
     ''' string.
     ''' </summary>
     Public Function rand() As String
         Dim sb As New StringBuilder()
-        Dim rT = rng.Next(1, 11)
-        If rT < 7 Then
+        Dim roll = rng.Next(1, 11)
+        If roll < 7 Then
             Dim str = rng.Next(1, 1000000).ToString("000000")
             For ix = 1 To 8
                 Dim pos = rng.Next(0, str.Length)
