@@ -6,7 +6,7 @@ Public Class Form1
     Dim major As Integer = Environment.OSVersion.Version.Major
     Dim minor As Integer = Environment.OSVersion.Version.Minor
     Dim rneed As Integer
-    Dim SystemDir As String = Environment.GetEnvironmentVariable("SystemDrive")
+    Dim SystemDrive As String = Environment.GetEnvironmentVariable("SystemDrive")
     Dim winDir As String = Environment.GetEnvironmentVariable("windir")
     Dim UserName As String
     Dim file As String
