@@ -14,7 +14,7 @@ Public Class Form1
     Dim x As String
     Dim rng As New Random()
     ' The names that rand() gives the scripts; other .bat files in the folder are the user's.
-    Dim scriptName As String = "^([0-9]{8}|[A-P]{8})\.bat$"
+    Dim scriptNamePattern As String = "^([0-9]{8}|[A-P]{8})\.bat$"
 
     ''' <summary>
     ''' Builds an 8-character name. When roll is below 7 (6 of 10 draws), characters come from a
@@ -50,7 +50,7 @@ Public Class Form1
             ' This cleanup runs even when the close was cancelled above.
             Dim sFilesList() As String = Directory.GetFiles(My.Computer.FileSystem.CurrentDirectory & "\", "*.bat", System.IO.SearchOption.TopDirectoryOnly)
             For Each sFile As String In sFilesList
-                If System.Text.RegularExpressions.Regex.IsMatch(Path.GetFileName(sFile), scriptName) Then My.Computer.FileSystem.DeleteFile(sFile)
+                If System.Text.RegularExpressions.Regex.IsMatch(Path.GetFileName(sFile), scriptNamePattern) Then My.Computer.FileSystem.DeleteFile(sFile)
             Next
         Catch ex As Exception
 
@@ -65,7 +65,7 @@ Public Class Form1
         Try
             Dim sFilesList() As String = Directory.GetFiles(My.Computer.FileSystem.CurrentDirectory & "\", "*.bat", System.IO.SearchOption.TopDirectoryOnly)
             For Each sFile As String In sFilesList
-                If System.Text.RegularExpressions.Regex.IsMatch(Path.GetFileName(sFile), scriptName) Then My.Computer.FileSystem.DeleteFile(sFile)
+                If System.Text.RegularExpressions.Regex.IsMatch(Path.GetFileName(sFile), scriptNamePattern) Then My.Computer.FileSystem.DeleteFile(sFile)
             Next
         Catch ex As Exception
 
