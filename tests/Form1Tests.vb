@@ -17,6 +17,8 @@ Public Class Form1Tests
         Dim form As New ric_1._1.Form1
         AddHandler form.Shown, Sub() GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(form.Controls("PictureBox1"), {EventArgs.Empty})
         Application.Run(form)
+        ' The program starts Explorer and exits without waiting for it.
+        Threading.SpinWait.SpinUntil(Function() File.ReadAllText(log).Contains("explorer.exe:"), 5000)
 
         Dim lines = File.ReadAllLines(log)
         Assert.Equal("cmd: cd """ & folder.Replace("%", "%%") & """", lines(0))
